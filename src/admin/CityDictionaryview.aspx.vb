@@ -781,18 +781,6 @@ Public Class CityDictionaryview
     End Class
     ' End Page class
 
-    Protected ReadOnly Property Profile() As System.Web.Profile.DefaultProfile
-        Get
-            Return Context.Profile
-        End Get
-    End Property
-
-    Protected ReadOnly Property ApplicationInstance() As System.Web.HttpApplication
-        Get
-            Return Context.ApplicationInstance
-        End Get
-    End Property
-
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         ' The page object must exist and be set as CurrentPage before Page_Init, which may
         ' redirect to login or to the list.
