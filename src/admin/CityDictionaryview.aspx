@@ -1,4 +1,4 @@
-<%@ page Language="vb" masterpagefile="~/admin/masterpage.master" autoeventwireup="false" CodeFile="CityDictionaryview.aspx.vb" inherits="CityDictionaryview" CodePage="65001" %>
+<%@ page Language="vb" masterpagefile="~/admin/masterpage.master" autoeventwireup="true" CodeFile="CityDictionaryview.aspx.vb" inherits="CityDictionaryview" CodePage="65001" %>
 <asp:Content id="Content" ContentPlaceHolderID="Content" Runat="Server">
 <%
 If ew_Empty(CityDictionary.Export) Then
