@@ -1,0 +1,114 @@
+Partial Public Class AspNetMaker9_Travel_System_Centralized
+
+    ''' <summary>
+    ''' Base of the delete page objects: the records whose keys the page is given (the key field
+    ''' in the query string, or the posted key_m values) are shown, and deleted when the form is
+    ''' posted with a_delete=D.
+    ''' </summary>
+    Public MustInherit Class cDeletePage
+        Inherits AspNetMakerPage
+        Implements IDisposable
+
+        Public Recordset As SqlDataReader
+        Public TotalRecs As Integer
+        Public RecCnt As Integer
+        Public RecKeys As New ArrayList
+
+        ' The derived constructor sets m_Table
+        Protected Sub New(ByVal APage As AspNetMaker9_Travel_System_Centralized, ByVal table As String)
+            m_ParentPage = APage
+            m_Page = Me
+            m_PageID = "delete"
+            m_PageObjName = table & "_delete"
+            m_PageObjTypeName = "c" & table & "_delete"
+            m_TableName = table
+            If Language Is Nothing Then Language = New cLanguage(Me)
+            If Conn Is Nothing Then Conn = New cConnection
+        End Sub
+
+        ' Page_Init: a user without delete permission goes back to the list
+        Public Sub Page_Init()
+            CurrentTable = m_Table
+            CheckSecurity(Function() Security.CanDelete(), m_Table.ListUrl)
+            ParentPage.Page_Loading()
+            Page_Load()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Page_Terminate("")
+        End Sub
+
+        ' Page main processing: the record keys, and the delete when the form is posted
+        Public Sub Page_Main()
+            Dim keys As String() = HttpContext.Current.Request.Form.GetValues("key_m")
+            If keys Is Nothing Then keys = New String() {ew_Get(m_Table.KeyField.FldName)}
+            Dim key As Integer
+            For Each sKey As String In keys
+                If Integer.TryParse(sKey, key) Then RecKeys.Add(key)
+            Next
+            If ew_Post("a_delete") = "D" Then
+                If DeleteRows() Then
+                    SuccessMessage = Language.Phrase("DeleteSuccess")
+                    Page_Terminate(m_Table.ReturnUrl)
+                Else
+                    FailureMessage = Language.Phrase("DeleteFailed")
+                End If
+            End If
+        End Sub
+
+        ' " FROM [dbo].[Table] WHERE [Key] IN (@k0, @k1, ...)", with its name, value pairs in params
+        Private Function KeyFrom(ByRef params As Object()) As String
+            Dim names As New List(Of String), values As New List(Of Object)
+            For i As Integer = 0 To RecKeys.Count - 1
+                names.Add("@k" & i)
+                values.Add("@k" & i)
+                values.Add(RecKeys(i))
+            Next
+            params = values.ToArray()
+            Return " FROM [dbo].[" & m_Table.TableVar & "] WHERE [" & m_Table.KeyField.FldName & "] IN (" & String.Join(", ", names) & ")"
+        End Function
+
+        ' The records of the keys; TotalRecs is their count
+        Public Function LoadRecordset() As SqlDataReader
+            TotalRecs = 0
+            If RecKeys.Count = 0 Then Return Nothing
+            Dim params As Object() = Nothing
+            Dim sFrom As String = KeyFrom(params)
+            TotalRecs = ew_ConvertToInt(Conn.ExecuteScalar("SELECT COUNT(*)" & sFrom, params))
+            Return Conn.GetDataReader("SELECT *" & sFrom, params)
+        End Function
+
+        ' Delete the records of the keys; False when none was deleted or the database refused
+        Private Function DeleteRows() As Boolean
+            If RecKeys.Count = 0 Then Return False
+            Dim params As Object() = Nothing
+            Dim sSql As String = "DELETE" & KeyFrom(params)
+            Try
+                Return Conn.Execute(sSql, params) > 0
+            Catch ex As SqlException
+                Return False
+            End Try
+        End Function
+
+        ' Load row values from the recordset
+        Public Sub LoadRowValues(ByVal dr As SqlDataReader)
+            Dim row As OrderedDictionary = Conn.GetRow(dr)
+            m_Table.Row_Selected(row)
+            For Each fld As cField In m_Table.Fields
+                Dim value As Object = row(fld.FldName)
+                ' A bit column arrives as Boolean; the page's check boxes test for "1"
+                If TypeOf value Is Boolean Then value = If(value, 1, 0)
+                fld.DbValue = value
+            Next
+        End Sub
+
+        ' Render the row's view values
+        Public Sub RenderRow()
+            m_Table.Row_Rendering()
+            For Each fld As cField In m_Table.Fields
+                fld.ViewValue = fld.CurrentValue
+            Next
+            m_Table.Row_Rendered()
+        End Sub
+    End Class
+End Class
