@@ -56,6 +56,15 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         End Set
     End Property
 
+    ' Run a page object's steps: the work of a page's Page_Load
+    Protected Sub RunPage(ByVal pageObj As AspNetMakerPage)
+        CurrentPage = pageObj
+        pageObj.Page_Init()
+        Response.Buffer = True
+        ew_Header(False)
+        pageObj.Page_Main()
+    End Sub
+
     ' Page Loading event
     Public Sub Page_Loading()
     End Sub

@@ -5,6 +5,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     ''' parent page.
     ''' </summary>
     Public Class AspNetMakerPage
+        Implements IDisposable
         Protected m_ParentPage As AspNetMaker9_Travel_System_Centralized
         Protected m_Page As AspNetMakerPage
         Protected m_PageID As String
@@ -15,6 +16,21 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public ObjForm As cFormObj
         Public PageHeader As String = ""
         Public PageFooter As String = ""
+
+        Public Sub New()
+        End Sub
+
+        ' A page object of a table's page, e.g. ("CompanyTerms", "delete") for CompanyTerms_delete
+        Protected Sub New(ByVal APage As AspNetMaker9_Travel_System_Centralized, ByVal table As String, ByVal pageID As String)
+            m_ParentPage = APage
+            m_Page = Me
+            m_PageID = pageID
+            m_PageObjName = table & "_" & pageID
+            m_PageObjTypeName = "c" & m_PageObjName
+            m_TableName = table
+            If Language Is Nothing Then Language = New cLanguage(Me)
+            If Conn Is Nothing Then Conn = New cConnection
+        End Sub
 
         Public ReadOnly Property ParentPage() As AspNetMaker9_Travel_System_Centralized
             Get
@@ -159,6 +175,36 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Security.UserID_Loaded()
         End Sub
 
+        ' Load the table's fields from the recordset's current row
+        Public Sub LoadRowValues(ByVal dr As SqlDataReader)
+            If dr Is Nothing Then Exit Sub
+            Dim row As OrderedDictionary = Conn.GetRow(dr)
+            m_Table.Row_Selected(row)
+            For Each fld As cField In m_Table.Fields
+                fld.DbValue = row(fld.FldName)
+            Next
+        End Sub
+
+        ' Render the row: a view row shows each field's value, then the page's own view values
+        Public Sub RenderRow()
+            m_Table.Row_Rendering()
+            If m_Table.RowType = 1 Then
+                For Each fld As cField In m_Table.Fields
+                    fld.ViewValue = fld.CurrentValue
+                Next
+                RenderViewValues()
+            End If
+            If m_Table.RowType <> 6 Then m_Table.Row_Rendered()
+        End Sub
+
+        ' View values of a page's own (lookups, formats)
+        Protected Overridable Sub RenderViewValues()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Page_Terminate("")
+        End Sub
+
         ' Dispose the page's objects and redirect when a URL is given
         Public Overridable Sub Page_Terminate(ByVal url As String)
             Page_Unload()
@@ -170,6 +216,13 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
                 HttpContext.Current.Response.Clear()
                 HttpContext.Current.Response.Redirect(sRedirectUrl)
             End If
+        End Sub
+
+        ' Page steps, run by the page's RunPage
+        Public Overridable Sub Page_Init()
+        End Sub
+
+        Public Overridable Sub Page_Main()
         End Sub
 
         ' Page events

@@ -2,8 +2,8 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
     ''' <summary>
     ''' Connection to the site's database (connection string "Travel_System_Centralized" in
-    ''' web.config). Temporary readers for lookups run on a second connection, so that they can be
-    ''' opened while a page's recordset is still being read.
+    ''' web.config). Temporary readers and single values for lookups run on a second connection,
+    ''' so that they can be read while a page's recordset is still being read.
     ''' </summary>
     Public Class cConnection
         Implements IDisposable
@@ -36,8 +36,10 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Return GetCommand(Open(Conn), sql, params).ExecuteReader()
         End Function
 
+        ' A single value, read on the lookup connection
         Public Function ExecuteScalar(ByVal sql As String, ByVal ParamArray params As Object()) As Object
-            Return GetCommand(Open(Conn), sql, params).ExecuteScalar()
+            CloseTempDataReader()
+            Return GetCommand(Open(TempConn), sql, params).ExecuteScalar()
         End Function
 
         Public Function Execute(ByVal sql As String, ByVal ParamArray params As Object()) As Integer

@@ -7,7 +7,6 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     ''' </summary>
     Public MustInherit Class cDeletePage
         Inherits AspNetMakerPage
-        Implements IDisposable
 
         Public Recordset As SqlDataReader
         Public TotalRecs As Integer
@@ -16,30 +15,19 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         ' The derived constructor sets m_Table
         Protected Sub New(ByVal APage As AspNetMaker9_Travel_System_Centralized, ByVal table As String)
-            m_ParentPage = APage
-            m_Page = Me
-            m_PageID = "delete"
-            m_PageObjName = table & "_delete"
-            m_PageObjTypeName = "c" & table & "_delete"
-            m_TableName = table
-            If Language Is Nothing Then Language = New cLanguage(Me)
-            If Conn Is Nothing Then Conn = New cConnection
+            MyBase.New(APage, table, "delete")
         End Sub
 
         ' Page_Init: a user without delete permission goes back to the list
-        Public Sub Page_Init()
+        Public Overrides Sub Page_Init()
             CurrentTable = m_Table
             CheckSecurity(Function() Security.CanDelete(), m_Table.ListUrl)
             ParentPage.Page_Loading()
             Page_Load()
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Page_Terminate("")
-        End Sub
-
         ' Page main processing: the record keys, and the delete when the form is posted
-        Public Sub Page_Main()
+        Public Overrides Sub Page_Main()
             Dim keys As String() = HttpContext.Current.Request.Form.GetValues("key_m")
             If keys Is Nothing Then keys = New String() {ew_Get(m_Table.KeyField.FldName)}
             Dim key As Integer
@@ -89,26 +77,5 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
                 Return False
             End Try
         End Function
-
-        ' Load row values from the recordset
-        Public Sub LoadRowValues(ByVal dr As SqlDataReader)
-            Dim row As OrderedDictionary = Conn.GetRow(dr)
-            m_Table.Row_Selected(row)
-            For Each fld As cField In m_Table.Fields
-                Dim value As Object = row(fld.FldName)
-                ' A bit column arrives as Boolean; the page's check boxes test for "1"
-                If TypeOf value Is Boolean Then value = If(value, 1, 0)
-                fld.DbValue = value
-            Next
-        End Sub
-
-        ' Render the row's view values
-        Public Sub RenderRow()
-            m_Table.Row_Rendering()
-            For Each fld As cField In m_Table.Fields
-                fld.ViewValue = fld.CurrentValue
-            Next
-            m_Table.Row_Rendered()
-        End Sub
     End Class
 End Class

@@ -8,7 +8,6 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     ''' </summary>
     Public MustInherit Class cListPage
         Inherits AspNetMakerPage
-        Implements IDisposable
 
         ' Paging state, read and set by the markup
         Public Recordset As SqlDataReader
@@ -18,16 +17,9 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public Pager As cPrevNextPager
         Public ListOptions As New cListOptions ' Row links
         Public ExportOptions As New cListOptions With {.Tag = "span", .Separator = "&nbsp;&nbsp;"}
-        Private RecordsetConn As New cConnection ' The recordset's own, so that other SQL can run while it is read
 
-        Protected Sub New(ByVal APage As AspNetMaker9_Travel_System_Centralized, ByVal pageObjName As String)
-            m_ParentPage = APage
-            m_Page = Me
-            m_PageID = "list"
-            m_PageObjName = pageObjName
-            m_PageObjTypeName = "c" & pageObjName
-            If Me.Language Is Nothing Then Me.Language = New cLanguage(Me)
-            If Conn Is Nothing Then Conn = New cConnection
+        Protected Sub New(ByVal APage As AspNetMaker9_Travel_System_Centralized, ByVal table As String)
+            MyBase.New(APage, table, "list")
         End Sub
 
         Public ReadOnly Property AddUrl() As String
@@ -37,7 +29,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         End Property
 
         ' Page_Init
-        Public Sub Page_Init()
+        Public Overrides Sub Page_Init()
             ' A signed-in user without list permission stays: LoadRecordset then gives no rows and
             ' the page shows the NoPermission text.
             CheckSecurity(Function() True, "")
@@ -56,20 +48,9 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Page_Load()
         End Sub
 
-        ' Dispose
-        Public Sub Dispose() Implements System.IDisposable.Dispose
-            Page_Terminate("")
-        End Sub
-
-        ' Page_Terminate, closing the recordset's connection too
-        Public Overrides Sub Page_Terminate(ByVal url As String)
-            RecordsetConn.Dispose()
-            MyBase.Page_Terminate(url)
-        End Sub
-
         ' Page main processing: the page size and the sort asked for, each kept in Session; a new
         ' one starts the list at its first record
-        Sub Page_Main()
+        Public Overrides Sub Page_Main()
             If IsNumeric(ew_Get("RecPerPage")) Then
                 m_Table.RecordsPerPage = ew_ConvertToInt(ew_Get("RecPerPage"))
                 m_Table.StartRecordNumber = 1
@@ -123,45 +104,8 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             TotalRecs = 0
             If Not Security.CanList Then Return Nothing
             TotalRecs = ew_ConvertToInt(Conn.ExecuteScalar("SELECT COUNT(*) FROM [dbo].[" & m_Table.TableVar & "]"))
-            Return RecordsetConn.GetDataReader(m_Table.SQL)
+            Return Conn.GetDataReader(m_Table.SQL)
         End Function
-
-        ' Load row values from recordset
-        Sub LoadRowValues(ByVal dr As SqlDataReader)
-            If dr Is Nothing Then Exit Sub
-            Dim row As OrderedDictionary = Conn.GetRow(dr)
-
-            ' Call Row Selected event
-            m_Table.Row_Selected(row)
-            For Each fld As cField In m_Table.Fields
-                ' A bit column is held as "1" or "0", which the list's check boxes compare with
-                If TypeOf row(fld.FldName) Is Boolean Then
-                    fld.DbValue = If(CBool(row(fld.FldName)), "1", "0")
-                Else
-                    fld.DbValue = row(fld.FldName)
-                End If
-            Next
-        End Sub
-
-        ' Render row values based on field settings
-        Sub RenderRow()
-
-            ' Call Row_Rendering event
-            m_Table.Row_Rendering()
-            If m_Table.RowType = 1 Then ' View row
-                For Each fld As cField In m_Table.Fields
-                    fld.ViewValue = fld.CurrentValue
-                Next
-                RenderViewValues()
-            End If
-
-            ' Call Row Rendered event
-            If m_Table.RowType <> 6 Then m_Table.Row_Rendered()
-        End Sub
-
-        ' View values of a page's own (lookups, formats), after each field took its value
-        Protected Overridable Sub RenderViewValues()
-        End Sub
 
         ' Row links, as the user's permissions allow; none in an export
         Sub SetupListOptions()

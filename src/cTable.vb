@@ -26,14 +26,15 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             End Get
         End Property
 
-        ' Value read from the database, which the row then holds
+        ' Value read from the database, which the row then holds; a bit as 1 or 0, which the pages'
+        ' check boxes compare with
         Public Property DbValue() As Object
             Get
                 Return m_DbValue
             End Get
             Set(ByVal value As Object)
                 m_DbValue = value
-                CurrentValue = value
+                CurrentValue = If(TypeOf value Is Boolean, If(value, 1, 0), value)
             End Set
         End Property
 

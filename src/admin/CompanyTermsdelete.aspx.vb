@@ -25,11 +25,7 @@ Public Class CompanyTermsdelete
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         CompanyTerms_delete = New cCompanyTerms_delete(Me)
-        CurrentPage = CompanyTerms_delete
-        CompanyTerms_delete.Page_Init()
-        Response.Buffer = True
-        ew_Header(False)
-        CompanyTerms_delete.Page_Main()
+        RunPage(CompanyTerms_delete)
     End Sub
 
     Protected Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs)

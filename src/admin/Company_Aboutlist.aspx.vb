@@ -23,12 +23,11 @@ Partial Class Company_Aboutlist
 
         ' Page constructor
         Public Sub New(ByVal APage As AspNetMaker9_Travel_System_Centralized)
-            MyBase.New(APage, "Company_About_list")
+            MyBase.New(APage, "Company_About")
 
             ' Initialize table objects
             If Company_About Is Nothing Then ParentPage.Company_About = New cCompany_About(Me)
             If ParentPage.Company_AboutDictionary Is Nothing Then ParentPage.Company_AboutDictionary = New cCompany_AboutDictionary(Me)
-            m_TableName = "Company_About"
             m_Table = Company_About
             CurrentTable = Company_About
         End Sub
@@ -37,16 +36,10 @@ Partial Class Company_Aboutlist
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Company_About_list = New cCompany_About_list(Me)
-        CurrentPage = Company_About_list
-        Company_About_list.Page_Init()
-        Response.Buffer = True
-        ew_Header(False)
-        Company_About_list.Page_Main()
+        RunPage(Company_About_list)
     End Sub
 
     Protected Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs)
-        If Not Company_About_list Is Nothing Then
-            Company_About_list.Dispose()
-        End If
+        If Company_About_list IsNot Nothing Then Company_About_list.Dispose()
     End Sub
 End Class

@@ -25,11 +25,7 @@ Public Class HomeSectiondelete
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         HomeSection_delete = New cHomeSection_delete(Me)
-        CurrentPage = HomeSection_delete
-        HomeSection_delete.Page_Init()
-        Response.Buffer = True
-        ew_Header(False)
-        HomeSection_delete.Page_Main()
+        RunPage(HomeSection_delete)
     End Sub
 
     Protected Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -23,11 +23,10 @@ Public Class TransportCompanylist
 
         ' Page constructor
         Public Sub New(ByVal APage As AspNetMaker9_Travel_System_Centralized)
-            MyBase.New(APage, "TransportCompany_list")
+            MyBase.New(APage, "TransportCompany")
 
             ' Initialize table object
             If TransportCompany Is Nothing Then ParentPage.TransportCompany = New cTransportCompany(Me)
-            m_TableName = "TransportCompany"
             m_Table = TransportCompany
             CurrentTable = TransportCompany
         End Sub
@@ -53,16 +52,10 @@ Public Class TransportCompanylist
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         TransportCompany_list = New cTransportCompany_list(Me)
-        CurrentPage = TransportCompany_list
-        TransportCompany_list.Page_Init()
-        Response.Buffer = True
-        ew_Header(False)
-        TransportCompany_list.Page_Main()
+        RunPage(TransportCompany_list)
     End Sub
 
     Protected Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs)
-        If Not TransportCompany_list Is Nothing Then
-            TransportCompany_list.Dispose()
-        End If
+        If TransportCompany_list IsNot Nothing Then TransportCompany_list.Dispose()
     End Sub
 End Class

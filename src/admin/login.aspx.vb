@@ -13,17 +13,11 @@ Partial Class login
         Public UserName As String = ""
 
         Public Sub New(ByVal APage As AspNetMaker9_Travel_System_Centralized)
-            m_ParentPage = APage
-            m_Page = Me
-            m_PageID = "login"
-            m_PageObjName = "Login_page"
-            m_PageObjTypeName = "cLogin"
-            Language = New cLanguage(Me)
-            Conn = New cConnection
+            MyBase.New(APage, "Login", "page")
             Security = New cAdvancedSecurity(Me)
         End Sub
 
-        Sub Page_Main()
+        Public Overrides Sub Page_Main()
             If HttpContext.Current.Request.HttpMethod <> "POST" Then Exit Sub
             UserName = ew_Post("username")
             If ew_Empty(UserName) Then
@@ -40,12 +34,10 @@ Partial Class login
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Login_page = New cLogin(Me)
-        CurrentPage = Login_page
-        ew_Header(False)
-        Login_page.Page_Main()
+        RunPage(Login_page)
     End Sub
 
     Protected Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs)
-        If Login_page IsNot Nothing Then Login_page.Page_Terminate("")
+        If Login_page IsNot Nothing Then Login_page.Dispose()
     End Sub
 End Class
