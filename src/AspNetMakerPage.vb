@@ -206,7 +206,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         End Sub
 
         ' Dispose the page's objects and redirect when a URL is given
-        Public Overridable Sub Page_Terminate(ByVal url As String)
+        Public Sub Page_Terminate(ByVal url As String)
             Page_Unload()
             ParentPage.Page_Unloaded()
             Dim sRedirectUrl As String = url
