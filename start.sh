@@ -22,4 +22,4 @@ echo $! >"$run/fastcgi.pid"
 sed -e "s|@SITE_PORT@|$SITE_PORT|; s|@FASTCGI_PORT@|$FASTCGI_PORT|; s|@RUN@|$run|g" nginx.conf >"$run/nginx.conf"
 nginx -c "$run/nginx.conf" -p "$run" -g "daemon off; pid $run/nginx.pid;" >"$run/nginx.log" 2>&1 &
 wait_port "$SQL_PORT"; wait_port "$FASTCGI_PORT"; wait_port "$SITE_PORT"
-echo "Site: http://127.0.0.1:$SITE_PORT/admin/"
+echo "Site: http://127.0.0.1:$SITE_PORT/admin/login.aspx"
