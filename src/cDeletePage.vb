@@ -20,7 +20,6 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         ' Page_Init: a user without delete permission goes back to the list
         Public Overrides Sub Page_Init()
-            CurrentTable = m_Table
             CheckSecurity(Function() Security.CanDelete(), m_Table.ListUrl)
             ParentPage.Page_Loading()
             Page_Load()

@@ -29,7 +29,6 @@ Partial Class Company_Aboutlist
             If Company_About Is Nothing Then ParentPage.Company_About = New cCompany_About(Me)
             If ParentPage.Company_AboutDictionary Is Nothing Then ParentPage.Company_AboutDictionary = New cCompany_AboutDictionary(Me)
             m_Table = Company_About
-            CurrentTable = Company_About
         End Sub
     End Class
     ' End Page class

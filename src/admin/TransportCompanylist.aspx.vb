@@ -28,7 +28,6 @@ Public Class TransportCompanylist
             ' Initialize table object
             If TransportCompany Is Nothing Then ParentPage.TransportCompany = New cTransportCompany(Me)
             m_Table = TransportCompany
-            CurrentTable = TransportCompany
         End Sub
 
         ' The adding and editing users' full names in place of their ids, and the dates formatted
