@@ -37,6 +37,20 @@ Public Class ViewTests
     End Sub
 
     <Fact>
+    Public Sub AFailingQueryShowsItsErrorNotNoRecord()
+        Dim c = Site.SignedIn("viewer", "pw")
+        Site.Sql("ALTER TABLE [dbo].[CityDictionary] RENAME TO [CityDictionaryAway]")
+        Try
+            Assert.Equal("/admin/CityDictionarylist.aspx", SiteFixture.GetPage(c, "CityDictionaryview.aspx?DictionaryID=41").Headers.Location.OriginalString)
+        Finally
+            Site.Sql("ALTER TABLE [dbo].[CityDictionaryAway] RENAME TO [CityDictionary]")
+        End Try
+        Dim html = SiteFixture.Text(SiteFixture.GetPage(c, "login.aspx"))
+        Assert.Contains("<p class=""ewErrorMessage"">", html)
+        Assert.DoesNotContain("No records found", html)
+    End Sub
+
+    <Fact>
     Public Sub UserWithoutViewPermissionGoesToTheList()
         Dim r = SiteFixture.GetPage(Site.SignedIn("lister", "pw"), "CityDictionaryview.aspx?DictionaryID=41")
         Assert.Equal("/admin/CityDictionarylist.aspx", r.Headers.Location.OriginalString)

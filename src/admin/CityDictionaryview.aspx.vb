@@ -469,9 +469,10 @@ Public Class CityDictionaryview
                     LoadRowValues(dr)
                     Return True
                 End If
-            Catch
-                ' Any error while reading is reported as False, the same as a missing record, so a
-                ' database failure reaches the user as "NoRecord".
+            Catch e As Exception
+                ' An error while reading is reported as False with its own message, which keeps
+                ' the caller from adding "NoRecord".
+                FailureMessage = e.Message
                 Return False
             Finally
                 ' This runs on every path, including the early Return statements, so the temporary
