@@ -321,7 +321,6 @@ Public Class CityDictionaryview
             End If
             gsExport = CityDictionary.Export ' Get export parameter, used in header
             gsExportFile = CityDictionary.TableVar ' Get export file, used in header
-            Dim sCharset As String = IIf(ew_NotEmpty("utf-8"), ";charset=utf-8", "")
             ' The export file name gets the record key. For example, DictionaryID=42 gives
             ' TableVar & "_42", and the underscore is added only when TableVar is not empty.
             If ew_Get("DictionaryID") <> "" Then
