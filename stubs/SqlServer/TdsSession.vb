@@ -34,7 +34,7 @@ Public Class TdsSession
                 Select Case type
                     Case &H12 : w.Write(New Byte() {0, 0, 16, 0, 6, 1, 0, 22, 0, 1, 4, 0, 23, 0, 1, &HFF, 15, 0, 7, &HD0, 0, 0, 2, 0})
                     Case &H10 : Login(message, w)
-                    Case 1 : Statements.Run(db, Chars(Left() \ 2), Nothing, w, False)
+                    Case 1 : Statements.Run(db, Chars(BytesLeft() \ 2), Nothing, w, False)
                     Case 3 : Rpc(w)
                     Case &HE : Transaction(w)
                     Case 6 : Done(w, DoneToken, DoneAttention, 0, 0)
@@ -109,7 +109,7 @@ Public Class TdsSession
             Dim proc = If(nameLength = &HFFFF, "#" & req.ReadUInt16(), Chars(nameLength))
             req.ReadUInt16()    ' option flags
             Dim pars As New List(Of KeyValuePair(Of String, Object))
-            While Left() > 0
+            While BytesLeft() > 0
                 Dim name = Chars(req.ReadByte())
                 req.ReadByte()      ' status (output parameters are not returned)
                 pars.Add(New KeyValuePair(Of String, Object)(name, ReadValue()))
@@ -206,7 +206,7 @@ Public Class TdsSession
         End Try
     End Sub
 
-    Private Function Left() As Long
+    Private Function BytesLeft() As Long
         Return req.BaseStream.Length - req.BaseStream.Position
     End Function
 
