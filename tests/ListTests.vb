@@ -1,6 +1,6 @@
 ''' <summary>
-''' The TransportCompany and Company_About list pages (jobs 3 and 4 of NOTES), through HTTP.
-''' Their users have levels 50 to 54; each test writes the rows it reads.
+''' The TransportCompany and Company_About list pages, through HTTP.
+''' Their users have levels 50 to 55; each test writes the rows it reads.
 ''' </summary>
 <Collection("site")>
 Public Class ListTests
